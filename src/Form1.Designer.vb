@@ -329,7 +329,7 @@ Partial Class Form1
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.Name = "Form1"
-        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
         Me.Text = "StreamPlayer"
         CType(Me.P_Titelbar, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.P_Close, System.ComponentModel.ISupportInitialize).EndInit()

@@ -233,8 +233,8 @@ Public Class Form1
 
 
     ''' <summary>
-    ''' Frees the stream before BASS_Free, then ends the process with End. No statement after a call
-    ''' to this method runs, and the Closing handler never returns.
+    ''' Frees the stream before BASS_Free, saves the user settings, then ends the process with End.
+    ''' No statement after a call to this method runs, and the Closing handler never returns.
     ''' </summary>
     Private Sub Close_Player()
 
@@ -244,6 +244,7 @@ Public Class Form1
         Bass.BASS_Stop()
         Bass.BASS_Free()
 
+        Save_Usersettings()
         End
     End Sub
 

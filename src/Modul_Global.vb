@@ -299,7 +299,7 @@ Module Modul_Global
             Station_Next_Button_Y = Int(value_array(1))
         End If
 
-        value_array = Load_Parameters(ini, "Custom_Button_1 ", "0,")
+        value_array = Load_Parameters(ini, "Custom_Button_1", "0,")
         If value_array.Length = 4 Then
             Custom_Button_1_Width = Int(value_array(2))
             Custom_Button_1_Height = Int(value_array(3))
@@ -308,7 +308,7 @@ Module Modul_Global
             Custom_Button_1_Y = Int(value_array(1))
         End If
 
-        value_array = Load_Parameters(ini, "Custom_Button_2 ", "0,")
+        value_array = Load_Parameters(ini, "Custom_Button_2", "0,")
         If value_array.Length = 4 Then
             Custom_Button_2_Width = Int(value_array(2))
             Custom_Button_2_Height = Int(value_array(3))

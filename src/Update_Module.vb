@@ -58,6 +58,8 @@ Module Update_Module
         If System.Diagnostics.Debugger.IsAttached Then
             Update_URL = "http://192.168.0.21/streamhost/" ' Updateserver
         End If
+        ' UPDATE_URL, where set, points the update host at another server, such as the stand-in of stubs/.
+        If Environment.GetEnvironmentVariable("UPDATE_URL") <> "" Then Update_URL = Environment.GetEnvironmentVariable("UPDATE_URL")
 
         Send_Update_Notification()
 
