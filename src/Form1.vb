@@ -506,6 +506,7 @@ Public Class Form1
     Private Sub ProgressBar1_MouseDown(sender As Object, e As MouseEventArgs) Handles ProgressBar1.MouseDown
         ChangeProgress(ProgressBar1, e)
         Bass.BASS_ChannelSetAttribute(Web_Stream, BASSAttribute.BASS_ATTRIB_VOL, ProgressBar1.Value / 100.0F)
+        User_volume = CSng(ProgressBar1.Value)
 
     End Sub
 

@@ -319,7 +319,9 @@ Module Modul_Global
 
         ' The call order fixes each image's index in Images: background is 0, close_button_normal
         ' 1, close_button_over 2, and so on. Each call adds exactly one image, so a missing file
-        ' never shifts later indexes. Reordering these calls moves every later index.
+        ' never shifts later indexes. Reordering these calls moves every later index. A second
+        ' reading (Dev_Mode) starts the list anew.
+        Images.Clear()
         Set_Image("background")
         Set_Image("close_button_normal")
         Set_Image("close_button_over")

@@ -28,9 +28,13 @@ Public NotInheritable Class AutoUpdater
 
     Public Shared Sub Start(url As String)
 
-        ' The event must come later on this thread, never inside Start.
+        ' The event must come later on this thread, never inside Start. A plain
+        ' SynchronizationContext (Mono leaves one after Application.Run) would post to the thread
+        ' pool, so it is treated like none.
         Dim context As SynchronizationContext = SynchronizationContext.Current
-        If context Is Nothing Then context = New WindowsFormsSynchronizationContext()
+        If context Is Nothing OrElse context.GetType() Is GetType(SynchronizationContext) Then
+            context = New WindowsFormsSynchronizationContext()
+        End If
 
         ' Under a test runner there is no entry assembly.
         Dim program As [Assembly] = [Assembly].GetEntryAssembly()

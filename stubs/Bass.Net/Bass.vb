@@ -7,12 +7,10 @@ Namespace Un4seen.Bass
     Public Enum BASSInit
         BASS_DEVICE_DEFAULT = 0
     End Enum
-
     <Flags>
     Public Enum BASSFlag
         BASS_STREAM_STATUS = &H800000
     End Enum
-
     Public Enum BASSAttribute
         BASS_ATTRIB_VOL = 2
     End Enum
@@ -42,15 +40,19 @@ Namespace Un4seen.Bass
         Friend Volume As Single = 1
         Friend ReadOnly Clock As New Diagnostics.Stopwatch
 
-        Friend Shared Function Find(handle As Integer) As Channel
-            Dim ch As Channel = Nothing
-            Return If(Table.TryGetValue(handle, ch), ch, Nothing)
+        ' Runs f on the channel under the lock; False for an unknown handle.
+        Friend Shared Function Use(handle As Integer, f As Action(Of Channel)) As Boolean
+            SyncLock Lock
+                Dim ch As Channel = Nothing
+                If Not Table.TryGetValue(handle, ch) Then Return False
+                f(ch)
+                Return True
+            End SyncLock
         End Function
     End Class
 
     Public NotInheritable Class Bass
-        Private Shared Freq As Integer = 44100
-        Private Shared LastHandle As Integer = 0
+        Private Shared Freq As Integer = 44100, LastHandle As Integer
 
         ''' <summary>No output device is opened; only freq is kept for the position.</summary>
         Public Shared Function BASS_Init(device As Integer, freq As Integer, flags As BASSInit, win As IntPtr) As Boolean
@@ -96,29 +98,28 @@ Namespace Un4seen.Bass
         End Function
 
         Public Shared Function BASS_ChannelPlay(handle As Integer, restart As Boolean) As Boolean
-            Return MitKanal(handle, Sub(ch)
-                                        If restart Then ch.Clock.Reset()
-                                        ch.Clock.Start()
-                                        If ch.Reader Is Nothing Then ' one reader per channel
-                                            ch.Reader = New Thread(Sub() Lesen(ch)) With {.IsBackground = True}
-                                            ch.Reader.Start()
-                                        End If
-                                    End Sub)
+            Return Channel.Use(handle, Sub(ch)
+                If restart Then ch.Clock.Reset()
+                ch.Clock.Start()
+                If ch.Reader Is Nothing Then ' one reader per channel
+                    ch.Reader = New Thread(Sub() Lesen(ch)) With {.IsBackground = True}
+                    ch.Reader.Start()
+                End If
+            End Sub)
         End Function
 
         ' Beendet also ends the reader at its next loop.
         Public Shared Function BASS_ChannelStop(handle As Integer) As Boolean
-            Return MitKanal(handle, Sub(ch)
-                                        ch.Clock.Stop()
-                                        ch.Beendet = True
-                                    End Sub)
+            Return Channel.Use(handle, Sub(ch)
+                ch.Clock.Stop()
+                ch.Beendet = True
+            End Sub)
         End Function
 
         Public Shared Function BASS_StreamFree(handle As Integer) As Boolean
-            Dim ch As Channel
+            Dim ch As Channel = Nothing
             SyncLock Channel.Lock
-                ch = Channel.Find(handle)
-                If ch Is Nothing Then Return False
+                If Not Channel.Table.TryGetValue(handle, ch) Then Return False
                 Channel.Table.Remove(handle)
                 ch.Beendet = True
                 ch.Clock.Stop()
@@ -133,12 +134,11 @@ Namespace Un4seen.Bass
         End Function
 
         Public Shared Function BASS_ChannelSetAttribute(handle As Integer, attrib As BASSAttribute, value As Single) As Boolean
-            Return MitKanal(handle, Sub(ch) ch.Volume = value)
+            Return Channel.Use(handle, Sub(ch) ch.Volume = value)
         End Function
-
         Public Shared Function BASS_ChannelGetAttribute(handle As Integer, attrib As BASSAttribute, ByRef value As Single) As Boolean
             Dim v As Single = value
-            Dim ok As Boolean = MitKanal(handle, Sub(ch) v = ch.Volume)
+            Dim ok As Boolean = Channel.Use(handle, Sub(ch) v = ch.Volume)
             value = v
             Return ok
         End Function
@@ -149,16 +149,15 @@ Namespace Un4seen.Bass
         End Function
 
         Public Shared Function BASS_ChannelGetInfo(handle As Integer, info As BASS_CHANNELINFO) As Boolean
-            Return MitKanal(handle, Sub(ch)
-                                        Dim br As String = ch.Response.Headers("icy-br")
-                                        info.Text = ch.Response.ContentType & If(br Is Nothing, "", ", " & br & " kbps")
-                                    End Sub)
+            Return Channel.Use(handle, Sub(ch)
+                Dim br As String = ch.Response.Headers("icy-br")
+                info.Text = ch.Response.ContentType & If(br Is Nothing, "", ", " & br & " kbps")
+            End Sub)
         End Function
 
         Public Shared Function BASS_ChannelGetTagsICY(handle As Integer) As String()
             Return Kopfzeilen(handle, True)
         End Function
-
         Public Shared Function BASS_ChannelGetTagsHTTP(handle As Integer) As String()
             Return Kopfzeilen(handle, False)
         End Function
@@ -171,33 +170,22 @@ Namespace Un4seen.Bass
         ''' <summary>Bytes of 16-bit stereo output at the Init freq, from the play clock.</summary>
         Public Shared Function BASS_ChannelGetPosition(handle As Integer) As Long
             Dim pos As Long = -1
-            MitKanal(handle, Sub(ch) pos = CLng(Math.Floor(ch.Clock.Elapsed.TotalSeconds * Freq)) * 4)
+            Channel.Use(handle, Sub(ch) pos = CLng(Math.Floor(ch.Clock.Elapsed.TotalSeconds * Freq)) * 4)
             Return pos
         End Function
-
         Public Shared Function BASS_ChannelBytes2Seconds(handle As Integer, bytes As Long) As Double
             Return bytes / (Freq * 4.0)
-        End Function
-
-        ' Runs f on the channel under the lock; False for an unknown handle.
-        Private Shared Function MitKanal(handle As Integer, f As Action(Of Channel)) As Boolean
-            SyncLock Channel.Lock
-                Dim ch As Channel = Channel.Find(handle)
-                If ch Is Nothing Then Return False
-                f(ch)
-                Return True
-            End SyncLock
         End Function
 
         ' Header lines as "name:value", only the icy- ones if icyOnly; Nothing where none.
         Private Shared Function Kopfzeilen(handle As Integer, icyOnly As Boolean) As String()
             Dim lines As New List(Of String)
-            MitKanal(handle, Sub(ch)
-                                 For Each name As String In ch.Response.Headers.AllKeys
-                                     If icyOnly AndAlso Not name.StartsWith("icy-", StringComparison.OrdinalIgnoreCase) Then Continue For
-                                     lines.Add(name & ":" & ch.Response.Headers(name))
-                                 Next
-                             End Sub)
+            Channel.Use(handle, Sub(ch)
+                For Each name As String In ch.Response.Headers.AllKeys
+                    If icyOnly AndAlso Not name.StartsWith("icy-", StringComparison.OrdinalIgnoreCase) Then Continue For
+                    lines.Add(name & ":" & ch.Response.Headers(name))
+                Next
+            End Sub)
             Return If(lines.Count = 0, Nothing, lines.ToArray())
         End Function
 

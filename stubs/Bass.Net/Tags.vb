@@ -17,13 +17,8 @@ Namespace Un4seen.Bass.AddOn.Tags
         ''' <summary>Fills tags from the channel's newest metadata, e.g. StreamTitle='Artist - Title';
         ''' False while there is none yet or the handle is unknown.</summary>
         Public Shared Function BASS_TAG_GetFromURL(handle As Integer, tags As TAG_INFO) As Boolean
-            Dim meta As String
-            SyncLock Channel.Lock
-                Dim ch As Channel = Channel.Find(handle)
-                If ch Is Nothing Then Return False
-                meta = ch.Meta
-            End SyncLock
-            If meta Is Nothing Then Return False
+            Dim meta As String = Nothing
+            If Not Channel.Use(handle, Sub(ch) meta = ch.Meta) OrElse meta Is Nothing Then Return False
             tags.NativeTags = meta.Replace(ChrW(0), "").Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
             For Each tag As String In tags.NativeTags
                 If tag.StartsWith("StreamTitle=") Then

@@ -9,9 +9,17 @@ Imports System.Threading
 ''' </summary>
 Module TestKit
 
-    Public ReadOnly Base_Dir As String = AppDomain.CurrentDomain.BaseDirectory
+    Public ReadOnly Base_Dir As String = Fixed_Base_Directory()
     Public ReadOnly Settings_File As String = Base_Dir & "user_settings.ini"
     Private Server As StationServer.StationServer
+
+    ' The program joins its paths onto the base directory as "skin\skin.ini", which needs the closing
+    ' separator that Mono leaves off in the test runner's application domain.
+    Private Function Fixed_Base_Directory() As String
+        Dim setup As AppDomainSetup = GetType(AppDomain).GetProperty("SetupInformationNoCopy", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(AppDomain.CurrentDomain)
+        If Not setup.ApplicationBase.EndsWith("/") Then setup.ApplicationBase &= "/"
+        Return AppDomain.CurrentDomain.BaseDirectory
+    End Function
 
     ''' <summary>
     ''' The stand-in server at the address that skin.ini names, started once for the whole run.
@@ -36,6 +44,7 @@ Module TestKit
         RadioPlayer.Module_User_Ssettings.User_start_Y = 0
         RadioPlayer.Modul_Global.Curent_Stream_Index = 0
         RadioPlayer.Modul_Global.Last_Titel = ""
+        RadioPlayer.Modul_Global.Current_Titel = "   "
         Dim player As New RadioPlayer.Form1
         player.Show()
         Application.DoEvents()
@@ -66,11 +75,30 @@ Module TestKit
         Return condition()
     End Function
 
-    Public Sub Pump(seconds As Double)
-        Wait_For(Function() False, seconds)
-    End Sub
+    ''' <summary>
+    ''' What a dialog says: its caption, its controls' texts and, for a message box, its message.
+    ''' </summary>
+    Public Function Dialog_Text(dialog As Form) As String
+        Dim text As String = dialog.Text
+        For Each child As Control In dialog.Controls
+            text &= vbLf & child.Text
+        Next
+        For Each field As FieldInfo In dialog.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance)
+            If field.FieldType Is GetType(String) Then text &= vbLf & CStr(field.GetValue(dialog))
+        Next
+        Return text
+    End Function
 
 End Module
+
+''' <summary>
+''' The test classes' base: readies the test domain before a test runs.
+''' </summary>
+Public MustInherit Class Test_Base
+    Protected Sub New()
+        Dim ready As String = Base_Dir
+    End Sub
+End Class
 
 ''' <summary>
 ''' While it lives, hands each modal dialog of this thread to Answer, which reads and closes it.
@@ -87,8 +115,8 @@ Public Class Dialog_Watcher
     End Sub
 
     Private Sub Check_Tick(sender As Object, e As EventArgs) Handles Check.Tick
-        For Each dialog As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If dialog.Modal AndAlso Not Seen.Contains(dialog) Then
+        For Each dialog As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) Not f.IsDisposed AndAlso f.Modal AndAlso f.Visible).ToList()
+            If Not Seen.Contains(dialog) Then
                 Seen.Add(dialog)
                 Answer(dialog)
             End If
