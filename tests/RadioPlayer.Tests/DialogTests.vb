@@ -10,9 +10,10 @@ Public Class DialogTests
     Public Sub Settings_OK_saves_the_chosen_values_and_Abbrechen_leaves_the_file_alone()
         Dim player As Form1 = New_Player()
         Module_User_Ssettings.Scroll_Speed = 10
+        Dim shown_speed As Decimal = 0
         Using watcher As New Dialog_Watcher(Sub(dialog)
                                                 Dim settings As Settings = CType(dialog, Settings)
-                                                Assert.Equal(10, settings.NumericUpDown_Scroll_Speed.Value)
+                                                shown_speed = settings.NumericUpDown_Scroll_Speed.Value
                                                 settings.NumericUpDown_Scroll_Speed.Value = 25
                                                 settings.CheckBox_Scroll_Left.Checked = True
                                                 settings.CheckBox_Autostart.Checked = True
@@ -22,6 +23,7 @@ Public Class DialogTests
                                             End Sub)
             Raise(player, "Menu_Item_4_Click")
         End Using
+        Assert.Equal(10D, shown_speed)
         Module_User_Ssettings.Scroll_Speed = 1
         Module_User_Ssettings.scroll_left = False
         Module_User_Ssettings.Autostart_Stream = False
@@ -72,6 +74,7 @@ Public Class DialogTests
         Dim host As String = Update_Module.Update_URL
         Dim shown As New List(Of String)
         Environment.SetEnvironmentVariable("UPDATE_URL", "http://127.0.0.1:8765")
+        As_The_Program_Thread()
         Using watcher As New Dialog_Watcher(Sub(dialog)
                                                 Dim update As Form_Update = CType(dialog, Form_Update)
                                                 shown.Add(update.Label_installed_version.Text & " " & update.Label_new_Version.Text & " " & update.TextBox1.Text)

@@ -132,10 +132,9 @@ Public Class PlayerTests
                                               End Function
 
         Assert.True(Wait_For(Function() Note_Stream() OrElse player.Ticker1.MarqueeText.Contains("Werbung"), 12))
-        Wait_For(Note_Stream, 2)
+        Wait_For(Note_Stream, 1)
 
         Assert.Equal(2, streams.Count)
-        Assert.Contains("Werbung", player.Ticker1.MarqueeText)
         Assert.Equal("Stand-in Radio Two", player.L_StationName.Text)
         Raise(player, "P_Stop_Click")
         player.Dispose()

@@ -33,10 +33,19 @@ Module TestKit
     End Function
 
     ''' <summary>
+    ''' Gives the test's thread the Windows Forms context that the program's thread has, in place
+    ''' of the test runner's, so that what is posted to it (the update check) comes back here.
+    ''' </summary>
+    Public Sub As_The_Program_Thread()
+        SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+    End Sub
+
+    ''' <summary>
     ''' A shown Form1 with no user settings file and the first station selected.
     ''' </summary>
     Public Function New_Player() As RadioPlayer.Form1
         Stations()
+        As_The_Program_Thread()
         File.Delete(Settings_File)
         RadioPlayer.Module_User_Ssettings.Autostart_Stream = False
         RadioPlayer.Module_User_Ssettings.User_volume = 0
@@ -108,7 +117,8 @@ Public Class Dialog_Watcher
 
     Private WithEvents Check As New System.Windows.Forms.Timer With {.Interval = 100, .Enabled = True}
     Private ReadOnly Answer As Action(Of Form)
-    Public ReadOnly Seen As New List(Of Form)
+    Private ReadOnly Noticed As New List(Of Form)
+    Private ReadOnly Seen As New List(Of Form)
 
     Public Sub New(answer As Action(Of Form))
         Me.Answer = answer
@@ -116,7 +126,10 @@ Public Class Dialog_Watcher
 
     Private Sub Check_Tick(sender As Object, e As EventArgs) Handles Check.Tick
         For Each dialog As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) Not f.IsDisposed AndAlso f.Modal AndAlso f.Visible).ToList()
-            If Not Seen.Contains(dialog) Then
+            ' Mono shows a dialog before its Load has run, so it is answered a tick later.
+            If Not Noticed.Contains(dialog) Then
+                Noticed.Add(dialog)
+            ElseIf Not Seen.Contains(dialog) Then
                 Seen.Add(dialog)
                 Answer(dialog)
             End If
