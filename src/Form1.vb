@@ -233,7 +233,8 @@ Public Class Form1
 
 
     ''' <summary>
-    ''' Frees the stream before BASS_Free, saves the user settings, then ends the process with End.
+    ''' Frees the stream before BASS_Free, saves the user settings, takes the tray icon away, then
+    ''' ends the process with End.
     ''' No statement after a call to this method runs, and the Closing handler never returns.
     ''' </summary>
     Private Sub Close_Player()
@@ -245,6 +246,7 @@ Public Class Form1
         Bass.BASS_Free()
 
         Save_Usersettings()
+        NotifyIcon1.Dispose()
         End
     End Sub
 

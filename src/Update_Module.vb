@@ -125,6 +125,7 @@ Module Update_Module
                         If AutoUpdaterDotNET.AutoUpdater.DownloadUpdate(args) Then
                             ' Notify Package-Update
                             Send_Update_Notification()
+                            Form1.NotifyIcon1.Dispose()
                             End
                         End If
 

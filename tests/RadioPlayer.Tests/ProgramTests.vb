@@ -1,7 +1,8 @@
 Imports System.Threading
 
 ''' <summary>
-''' RadioPlayer.exe run as a user runs it, under Mono, driven with xdotool: what ends the program.
+''' RadioPlayer.exe run as a user runs it, under Mono, driven with xdotool: what ends the program,
+''' with a system tray shown, where the program's tray icon docks.
 ''' </summary>
 Public Class ProgramTests
     Inherits Test_Base
@@ -10,7 +11,7 @@ Public Class ProgramTests
     Public Sub Closing_after_a_drag_saves_the_place_and_ends_the_program()
         Dim folder As String = Copy_Program(True)
         Dim others As String() = Windows("^StreamPlayer$")
-        Using program As Process = Start_Program(folder, Nothing)
+        Using tray As New System_Tray, program As Process = Start_Program(folder, Nothing)
             Dim window As String = Find_Window("^StreamPlayer$", others)
             Dim place As Point = Window_Place(window)
             Xdotool("mousemove " & place.X + 50 & " " & place.Y + 12 & " mousedown 1 mousemove " & place.X - 250 & " " & place.Y - 288 & " mouseup 1")
@@ -20,6 +21,7 @@ Public Class ProgramTests
             Xdotool("mousemove " & moved.X + 384 & " " & moved.Y + 12 & " click 1")
 
             Assert.True(program.WaitForExit(10000))
+            Assert.Equal(0, program.ExitCode)
             Dim settings As String = File.ReadAllText(Path.Combine(folder, "user_settings.ini"))
             Assert.Contains("Pos_x=" & moved.X, settings)
             Assert.Contains("Pos_y=" & moved.Y, settings)
@@ -32,12 +34,13 @@ Public Class ProgramTests
         Dim notifications As Integer = server.Notifications.Count
         Dim folder As String = Copy_Program(True)
         Dim others As String() = Windows("^Update$")
-        Using program As Process = Start_Program(folder, "http://127.0.0.1:8765")
+        Using tray As New System_Tray, program As Process = Start_Program(folder, "http://127.0.0.1:8765")
             Dim dialog As String = Find_Window("^Update$", others)
             ' The changelog box has the focus; the tab goes on to "Update laden".
             Xdotool("windowfocus --sync " & dialog & " key Tab space")
 
             Assert.True(program.WaitForExit(10000))
+            Assert.Equal(0, program.ExitCode)
             Assert.True(File.Exists(Path.Combine(folder, "StreamPlayer_Update.exe")))
             Assert.Equal(notifications + 2, server.Notifications.Count)
         End Using
@@ -114,5 +117,27 @@ Public Class ProgramTests
         Next
         Return place
     End Function
+
+    ''' <summary>
+    ''' Debian's trayer on the test display as a desktop's system tray, until it is disposed.
+    ''' </summary>
+    Private Class System_Tray
+        Implements IDisposable
+
+        Private ReadOnly Tray As Process
+
+        Public Sub New()
+            Dim others As String() = Windows("^panel$")
+            Tray = Process.Start(New ProcessStartInfo("trayer", "--edge top --align right --widthtype pixel --width 100 --height 24") With {.UseShellExecute = False})
+            Find_Window("^panel$", others)
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Tray.Kill()
+            Tray.WaitForExit()
+            Tray.Dispose()
+        End Sub
+
+    End Class
 
 End Class
