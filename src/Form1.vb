@@ -216,7 +216,7 @@ Public Class Form1
         ' dragged exactly to 0,0 is therefore not restored there.
         If User_start_x = 0 And User_start_Y = 0 Then
             Dim resolution As System.Drawing.Rectangle = System.Windows.Forms.Screen.FromControl(Me).WorkingArea
-            Me.Top = resolution.Height - Player_Height
+            Me.Top = resolution.Bottom - Player_Height
             Me.Left = resolution.Right - Player_Width
         Else
             Me.Top = User_start_Y
@@ -367,14 +367,14 @@ Public Class Form1
                     End If
 
                 Else
-                    Current_Titel = [String].Format(tag_info.artist.ToString(), Encoding.Default) + " - " + [String].Format(tag_info.title.ToString(), Encoding.Default)
+                    Current_Titel = tag_info.artist.ToString() + " - " + tag_info.title.ToString()
 
                 End If
 
                 ' Last_Titel drives the change check above and, together with Last_Artist, the
                 ' cover search.
-                Last_Titel = [String].Format(tag_info.title.ToString(), Encoding.Default)
-                Last_Artist = [String].Format(tag_info.artist.ToString(), Encoding.Default)
+                Last_Titel = tag_info.title.ToString()
+                Last_Artist = tag_info.artist.ToString()
 
                 If Benachrichtigung_Change_Titel Then
                     NotifyIcon1.BalloonTipText = Current_Titel
@@ -409,6 +409,8 @@ Public Class Form1
             playedtime = CSng(Bass.BASS_ChannelBytes2Seconds(Web_Stream, pos))
             l_time.Text = Utils.FixTimespan(playedtime, "HHMMSS")
         End If
+        ' The last tick's image is freed as the new one takes its place.
+        If P_Spectrum.Image IsNot Nothing Then P_Spectrum.Image.Dispose()
         P_Spectrum.Image = Spectrum.CreateSpectrumWave(Web_Stream, P_Spectrum.Width, P_Spectrum.Height, RGB_Spectrum_Color1, RGB_Spectrum_Color2, Color.Transparent, 1, True, False, True)
 
     End Sub
@@ -684,6 +686,8 @@ Public Class Form1
                     End If
 
                     Bass.BASS_ChannelSlideAttribute(Web_Stream, BASSAttribute.BASS_ATTRIB_VOL, 0.0F, 2200)
+                    ' The slide runs on its own; the channel is stopped once it has faded out.
+                    Threading.Thread.Sleep(2200)
 
                     RetVal = CType(Bass.BASS_ChannelStop(Web_Stream), Integer)
 

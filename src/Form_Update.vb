@@ -17,13 +17,17 @@ Public Class Form_Update
 
     Private Sub Form_Update_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         'Versionsinfos anzeigen
-        Dim s As String
+        Dim s As String = ""
 
-        Using client = New WebClient()
-            s = client.DownloadString(Dialog_Release)
-        End Using
+        ' Without the changelog (offline, or an error from the server) the box stays empty.
+        Try
+            Using client = New WebClient()
+                s = client.DownloadString(Dialog_Release)
+            End Using
+        Catch ex As WebException
+        End Try
         ' A multiline TextBox breaks lines only on CR LF, so LF-only notes would show as one line.
-        s = s.Replace(vbLf, vbCrLf)
+        s = s.Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf)
         TextBox1.Text = s
         TextBox1.SelectionLength = 0
         TextBox1.SelectionStart = 0

@@ -27,8 +27,6 @@ Public Class INIDatei
 
     Public Sub WertSchreiben(Sektion As String, Schluessel As String, Wert As String)
         Ini.WriteString(Sektion, Schluessel, Wert)
-        ' memIni keeps the text it built for the last save until Update rebuilds it.
-        Ini.Update()
         Ini.SaveToFile(Dateiname)
     End Sub
 

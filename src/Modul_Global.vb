@@ -151,7 +151,7 @@ Module Modul_Global
         ' before the split below.
         If ext.ToLower = ".pls" Then tmp = Get_Strem_From_Pls(tmp)
 
-        Stream_URL = tmp.Split(";")
+        Stream_URL = tmp.Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
 
         tmp = ini.WertLesen("MAIN", "Dev_Mode", "0", 1024)
         ' Dev mode is on only for the exact value "1"; any other value turns it off.
@@ -198,7 +198,7 @@ Module Modul_Global
             Titel_Heigh = Int(value_array(3))
         End If
 
-        Titel_Color = ini.WertLesen("SKIN", "Titel_Color", 10, 1024)
+        Titel_Color = ini.WertLesen("SKIN", "Titel_Color", "#ffffff", 1024)
         Titel_BackColor = ini.WertLesen("SKIN", "Titel_BackColor", "", 1024)
 
         value_array = Load_Parameters(ini, "Cover", "0,")
@@ -209,16 +209,16 @@ Module Modul_Global
             Cover_Height = Int(value_array(3))
         End If
 
-        value_array = Load_Parameters(ini, "Stream_Info", "0,")
+        value_array = Load_Parameters(ini, "Stream_Info", "0,0")
         ' Here there is no length check: only X and Y are used, so the entry needs at least two
-        ' values.
+        ' values; a missing entry reads as 0,0.
         Stream_Info_X = Int(value_array(0))
         Stream_Info_Y = Int(value_array(1))
 
         Stream_Info_Color = ini.WertLesen("SKIN", "Stream_Info_Color", "#ffffff", 1024)
         Stream_Info_BackColor = ini.WertLesen("SKIN", "Stream_Info_BackColor", "", 1024)
 
-        value_array = Load_Parameters(ini, "Time", "0,")
+        value_array = Load_Parameters(ini, "Time", "0,0")
         Time_X = Int(value_array(0))
         Time_Y = Int(value_array(1))
 
@@ -370,11 +370,11 @@ Module Modul_Global
         ' base directory.
         Dim Image_Path As String = System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory & "skin", ImageName & ".png")
         Try
-            Using fs = New FileStream(Image_Path, FileMode.Open)
+            Using fs = New FileStream(Image_Path, FileMode.Open, FileAccess.Read), img = Image.FromStream(fs)
                 ' Image.FromStream needs its stream for the image's lifetime, so it is copied into
                 ' a new Bitmap before the Using block closes the file. On any failure the error is
                 ' shown and the PictureBox keeps its old image.
-                Pbox.BackgroundImage = CType(New Bitmap(Image.FromStream(fs)), Image)
+                Pbox.BackgroundImage = CType(New Bitmap(img), Image)
             End Using
         Catch ex As Exception
             MessageBox.Show("Filename: " & Image_Path & Environment.NewLine & Environment.NewLine & "Exception: " & ex.ToString, "Error Opening Image File")

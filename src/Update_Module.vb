@@ -32,7 +32,7 @@ Module Update_Module
 
             Dim request As System.Net.HttpWebRequest = System.Net.HttpWebRequest.Create(url)
             Dim encoding As System.Text.UTF8Encoding = New System.Text.UTF8Encoding
-            Dim postData As String = "version=" & enc
+            Dim postData As String = "version=" & Uri.EscapeDataString(enc)
             Dim byteData() As Byte = encoding.GetBytes(postData)
             request.Method = "POST"
             request.ContentType = "application/x-www-form-urlencoded"
@@ -45,6 +45,7 @@ Module Update_Module
 
             response = request.GetResponse()
             Dim reader As System.IO.StreamReader = New System.IO.StreamReader(response.GetResponseStream())
+            response.Close()
 
         Catch
 

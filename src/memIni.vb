@@ -24,7 +24,7 @@ Public Class memIni
 #Region "Public Functions"
 
     ''' <summary>
-    ''' Removes every line of the section whose key is exactly Key, with no trimming. Returns True
+    ''' Removes every line of the section whose key, once trimmed, is Key. Returns True
     ''' if at least one line was removed.
     ''' </summary>
     Public Function EraseKey(ByVal Selection As String, ByVal Key As String) As Boolean
@@ -38,7 +38,7 @@ Public Class memIni
             Dim sp As Integer = line.IndexOf(SplitChar)
             If line.Substring(0, sp).Equals(section) Then
                 line = line.Remove(0, sp + 1)
-                If Not line.Split(AssignChar)(0).Equals(Key) Then
+                If Not line.Split(AssignChar)(0).Trim().Equals(Key) Then
                     line = section & SplitChar & line
                     tmpList.Add(line)
                 Else
@@ -158,7 +158,8 @@ Public Class memIni
     Public Sub ReadSelections(ByVal Selections As List(Of String))
         For Each line As String In IniData
             Dim sp As Integer = line.IndexOf(SplitChar)
-            If sp <> IDX_ERROR Then
+            ' Lines with no section (sp = 0) name none.
+            If sp > 0 Then
                 ' Drops the brackets, for example "[MAIN]•x=1": sp = 6, so Substring(1, 4) gives
                 ' "MAIN".
                 Dim value As String = line.Substring(1, sp - 2)
@@ -203,9 +204,8 @@ Public Class memIni
 
                 If cs.Equals(section) Then
                     If line.Split(AssignChar)(0).Trim().Equals(Key) Then
-                        ' Only the text between the first and second "=" is returned, so "url=a=b"
-                        ' reads as "a".
-                        result = line.Split(AssignChar)(1).TrimStart()
+                        ' All the text after the first "=" is returned, so "url=a=b" reads as "a=b".
+                        result = line.Split({AssignChar}, 2)(1).TrimStart()
                         Exit For
                     End If
                 End If
@@ -251,8 +251,8 @@ Public Class memIni
 
         Try
             result = True
-            ' The old value is kept only up to its next "=".
-            IniData(idx) = section & SplitChar & NewKey & AssignChar & line.Split(AssignChar)(1)
+            ' The old value is kept whole, with any "=" it holds.
+            IniData(idx) = section & SplitChar & NewKey & AssignChar & line.Split({AssignChar}, 2)(1)
         Catch ex As Exception
             result = False
         End Try
@@ -324,11 +324,8 @@ Public Class memIni
     Public Overrides Function ToString() As String
         Dim r As New System.Text.StringBuilder
 
-        ' Output comes from Selections, which is built here only if it was never built before.
-        ' Update rebuilds it from the current data.
-        If IsNothing(Selections) Then
-            Me.Update()
-        End If
+        ' Output comes from Selections, which Update rebuilds here from the current data.
+        Me.Update()
 
         For Each selec As String In Selections
             r.AppendLine(selec)
@@ -393,8 +390,8 @@ Public Class memIni
                 line = line.Remove(0, sp + 1)
 
                 If cs.Equals(section) Then
-                    ' Compares the text between the first and second "=", trimmed only at the end.
-                    If line.Split(AssignChar)(1).TrimEnd().Equals(Value) Then
+                    ' Compares all the text after the first "=", trimmed only at the end.
+                    If line.Split({AssignChar}, 2)(1).TrimEnd().Equals(Value) Then
                         result = True
                         Exit For
                     End If
@@ -412,7 +409,8 @@ Public Class memIni
             IniData = New List(Of String)
         End If
 
-        ' Replaces the first line whose section and key match exactly, with no trimming.
+        ' Replaces the first line whose section matches and whose key matches once trimmed, as
+        ' ReadString reads it.
         For Each line As String In IniData
             Dim sp As String = CStr(line.IndexOf(SplitChar))
 
@@ -420,7 +418,7 @@ Public Class memIni
                 Dim cs As String = line.Substring(0, CInt(sp))
                 line = line.Remove(0, CInt(sp + 1))
 
-                If cs.Equals(section) AndAlso line.Split(AssignChar)(0).Equals(Key) Then
+                If cs.Equals(section) AndAlso line.Split(AssignChar)(0).Trim().Equals(Key) Then
                     Exit For
                 End If
             End If

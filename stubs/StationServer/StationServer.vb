@@ -8,7 +8,7 @@ Public Class StationServer
 
     Private Const Meta_Interval As Integer = 2000
 
-    Private Shared ReadOnly Titles_One As String() = {"Anna Beispiel - Morgenlicht", "Die Platzhalter - Sommerwind", "Max Muster - Nachtfahrt"}
+    Private Shared ReadOnly Titles_One As String() = {"Anna Beispiel - Morgenlicht", "Die Platzhalter - Sommerwind", "Max Muster - Nachtfahrt {Live}"}
     Private Shared ReadOnly Titles_Two As String() = {"Lena Probe - Stadtlichter", "Stand-in Radio Two - Werbung", "Tom Test - Regenbogen"}
 
     Private ReadOnly Listener As New HttpListener

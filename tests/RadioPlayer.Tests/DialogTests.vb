@@ -95,6 +95,23 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub The_update_dialog_shows_both_versions_when_the_changelog_cannot_be_had()
+        Stations()
+        Update_Module.Dialog_Old_version = "1.0.0.0"
+        Update_Module.Dialog_New_version = "99.0.0.0"
+        Update_Module.Dialog_Release = "http://127.0.0.1:8765/software_updates/streamplayer/missing.txt"
+        Dim shown As String = Nothing
+        Using watcher As New Dialog_Watcher(Sub(dialog)
+                                                Dim update As Form_Update = CType(dialog, Form_Update)
+                                                shown = update.Label_installed_version.Text & " " & update.Label_new_Version.Text & " " & update.TextBox1.Text
+                                                update.Button2.PerformClick()
+                                            End Sub), update_dialog As New Form_Update
+            update_dialog.ShowDialog()
+        End Using
+        Assert.Equal("1.0.0.0 99.0.0.0 ", shown)
+    End Sub
+
+    <Fact>
     Public Sub The_ticker_scrolls_its_way_and_comes_back_from_the_other_side()
         For Each way As Ticker.Direction In {Ticker.Direction.Left, Ticker.Direction.Right}
             Using host As New Form With {.ClientSize = New Size(200, 40)}

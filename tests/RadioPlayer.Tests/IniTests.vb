@@ -11,7 +11,7 @@ Public Class IniTests
         Dim skin As String = Path.GetTempFileName()
         File.WriteAllText(skin, "[MAIN]" & vbLf & "StreamURL=http://a/one;http://b/two" & vbLf & "Dev_Mode=1" & vbLf &
                           "[SKIN]" & vbLf & "Close_Button=1,2,3,4" & vbLf & "Titel_Color=#123456" & vbLf &
-                          "Custom_Button_1=5,6,7,8" & vbLf & "Stream_Info=9,10" & vbLf & "Time=11,12" & vbLf &
+                          "Custom_Button_1=5,6,7,8" & vbLf &
                           "[CUSTOM]" & vbLf & "Reconnect_Trigger=Werbung" & vbLf & "Custom_Link_2=http://c/" & vbLf)
         Modul_Global.Cover_Width = 777
         Modul_Global.Inifile_name = skin
@@ -22,13 +22,13 @@ Public Class IniTests
         Assert.True(Modul_Global.DEV_MODE)
         Assert.Equal({1, 2, 3, 4}, {Modul_Global.Close_Button_X, Modul_Global.Close_Button_Y, Modul_Global.Close_Button_Width, Modul_Global.Close_Button_Height})
         Assert.Equal({5, 6, 7, 8}, {Modul_Global.Custom_Button_1_X, Modul_Global.Custom_Button_1_Y, Modul_Global.Custom_Button_1_Width, Modul_Global.Custom_Button_1_Height})
-        Assert.Equal({9, 10}, {Modul_Global.Stream_Info_X, Modul_Global.Stream_Info_Y})
         Assert.Equal("#123456", Modul_Global.Titel_Color)
         Assert.Equal(Color.FromArgb(&H12, &H34, &H56), Modul_Global.HexToColor(Modul_Global.Titel_Color))
         Assert.Equal("Werbung", Modul_Global.Reconnect_Trigger)
         Assert.Equal("http://c/", Modul_Global.Custom_Link_2)
         ' Missing entries: the declared value stays, or the default of the call.
         Assert.Equal(777, Modul_Global.Cover_Width)
+        Assert.Equal({0, 0, 0, 0}, {Modul_Global.Stream_Info_X, Modul_Global.Stream_Info_Y, Modul_Global.Time_X, Modul_Global.Time_Y})
         Assert.Equal(400, Modul_Global.Player_Width)
         Assert.Equal("", Modul_Global.Custom_Link_1)
         ' One image a name, the error image where a file is missing.
@@ -78,13 +78,16 @@ Public Class IniTests
     <Fact>
     Public Sub MemIni_loads_reads_writes_renames_erases_lists_and_saves()
         Dim ini As New memIni
-        ini.LoadFromString("[A]" & vbCrLf & "x = 1" & vbCrLf & "y=2" & vbCrLf & "[B]" & vbCrLf & "z=3" & vbCrLf)
+        ini.LoadFromString("[A]" & vbCrLf & "x = 1" & vbCrLf & "y=2" & vbCrLf & "[B]" & vbCrLf & "z=3" & vbCrLf & "q=a=b" & vbCrLf)
 
         Assert.Equal("1", ini.ReadString("A", "x", "d"))
         Assert.Equal("d", ini.ReadString("A", "missing", "d"))
         Assert.True(ini.KeyExists("A", "y"))
         Assert.True(ini.ValueExsits("B", "3"))
         Assert.False(ini.ValueExsits("C", "3"))
+        ' A value may hold "=" itself, as an address with a query does.
+        Assert.Equal("a=b", ini.ReadString("B", "q"))
+        Assert.True(ini.ValueExsits("B", "a=b"))
 
         Dim sections As New List(Of String)
         ini.ReadSelections(sections)
@@ -92,6 +95,8 @@ Public Class IniTests
         Dim keys As New List(Of String)
         ini.ReadSectionValues("A", keys)
         Assert.Equal({"x ", "y"}, keys)
+        ini.WriteString("A", "x", "9")
+        Assert.Equal("9", ini.ReadString("A", "x"))
 
         ini.WriteString("A", "y", "5")
         ini.WriteString("B", "w", "6")
@@ -113,9 +118,12 @@ Public Class IniTests
 
         Dim file_name As String = Path.GetTempFileName()
         Assert.True(ini.SaveToFile(file_name))
+        ' A second save writes what was changed since the first.
+        ini.WriteString("C", "z", "4")
+        Assert.True(ini.SaveToFile(file_name))
         Dim again As New memIni
         again.LoadFromFile(file_name)
-        Assert.Equal("3", again.ReadString("C", "z"))
+        Assert.Equal("4", again.ReadString("C", "z"))
         Assert.False(again.SelectionExsits("A"))
         File.Delete(file_name)
         Assert.Throws(Of FileNotFoundException)(Sub() again.LoadFromFile(file_name))

@@ -7,7 +7,7 @@ Imports Un4seen.Bass
 Public Class PlayerTests
     Inherits Test_Base
 
-    Private Shared ReadOnly Titles_One As String() = {"Anna Beispiel - Morgenlicht", "Die Platzhalter - Sommerwind", "Max Muster - Nachtfahrt"}
+    Private Shared ReadOnly Titles_One As String() = {"Anna Beispiel - Morgenlicht", "Die Platzhalter - Sommerwind", "Max Muster - Nachtfahrt {Live}"}
 
     <Fact>
     Public Sub Start_paints_the_skin_at_the_lower_right_and_a_missing_image_gives_the_error_image()
@@ -23,7 +23,7 @@ Public Class PlayerTests
         Assert.Same(Modul_Global.Images(3), player.P_Play.BackgroundImage)
         Assert.Equal(80, player.ProgressBar1.Value)
         Dim area As Rectangle = Screen.FromControl(player).WorkingArea
-        Assert.Equal(New Point(area.Right - 400, area.Height - 200), player.Location)
+        Assert.Equal(New Point(area.Right - 400, area.Bottom - 200), player.Location)
 
         Modul_Global.Set_Image("no_such_image")
         Dim shown As Bitmap = Modul_Global.Images.Last()
@@ -50,6 +50,12 @@ Public Class PlayerTests
         ' No network here: the cover search finds nothing.
         Assert.Equal(Base_Dir & "skin\no_cover.png", player.P_Cover.ImageLocation)
         Assert.Equal(player.P_Spectrum.Size, player.P_Spectrum.Image.Size)
+        ' Each tick's spectrum image takes the place of the last, which is freed.
+        Dim spectrum As Image = player.P_Spectrum.Image
+        Assert.True(Wait_For(Function() player.P_Spectrum.Image IsNot spectrum, 1))
+        Assert.Throws(Of ArgumentException)(Function() spectrum.Width)
+        ' A title may hold braces.
+        Assert.True(Wait_For(Function() player.Ticker1.MarqueeText = Titles_One(2), 10))
 
         Raise(player, "P_Stop_Click")
         player.Dispose()
@@ -144,7 +150,7 @@ Public Class PlayerTests
     Public Sub A_playlist_address_plays_its_first_file()
         Dim player As Form1 = New_Player()
         Dim skin As String = Path.GetTempFileName()
-        File.WriteAllText(skin, "[MAIN]" & vbLf & "StreamURL=http://127.0.0.1:8765/stations.pls" & vbLf & "[SKIN]" & vbLf & "Stream_Info=0,0" & vbLf & "Time=0,0" & vbLf)
+        File.WriteAllText(skin, "[MAIN]" & vbLf & "StreamURL=http://127.0.0.1:8765/stations.pls" & vbLf)
         Modul_Global.Inifile_name = skin
         Modul_Global.Read_INI()
 
