@@ -686,8 +686,6 @@ Public Class Form1
                     End If
 
                     Bass.BASS_ChannelSlideAttribute(Web_Stream, BASSAttribute.BASS_ATTRIB_VOL, 0.0F, 2200)
-                    ' The slide runs on its own; the channel is stopped once it has faded out.
-                    Threading.Thread.Sleep(2200)
 
                     RetVal = CType(Bass.BASS_ChannelStop(Web_Stream), Integer)
 
