@@ -41,11 +41,11 @@ Partial Class Form1
         Me.P_Spectrum = New System.Windows.Forms.PictureBox()
         Me.NotifyIcon1 = New System.Windows.Forms.NotifyIcon(Me.components)
         Me.ContextMenuStrip1 = New System.Windows.Forms.ContextMenuStrip(Me.components)
-        Me.Menu_Item_2 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.Menu_Item_4 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.Menu_Item_3 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Menu_Item_Show = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Menu_Item_Settings = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Menu_Item_Exit = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator1 = New System.Windows.Forms.ToolStripSeparator()
-        Me.Menu_Item_1 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Menu_Item_About = New System.Windows.Forms.ToolStripMenuItem()
         Me.L_StationName = New System.Windows.Forms.Label()
         Me.P_button_back = New System.Windows.Forms.PictureBox()
         Me.P_button_next = New System.Windows.Forms.PictureBox()
@@ -202,38 +202,38 @@ Partial Class Form1
         '
         'ContextMenuStrip1
         '
-        Me.ContextMenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Menu_Item_2, Me.Menu_Item_4, Me.Menu_Item_3, Me.ToolStripSeparator1, Me.Menu_Item_1})
+        Me.ContextMenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Menu_Item_Show, Me.Menu_Item_Settings, Me.Menu_Item_Exit, Me.ToolStripSeparator1, Me.Menu_Item_About})
         Me.ContextMenuStrip1.Name = "ContextMenuStrip1"
         Me.ContextMenuStrip1.Size = New System.Drawing.Size(146, 98)
         '
-        'Menu_Item_2
+        'Menu_Item_Show
         '
-        Me.Menu_Item_2.Name = "Menu_Item_2"
-        Me.Menu_Item_2.Size = New System.Drawing.Size(145, 22)
-        Me.Menu_Item_2.Text = "Anzeigen"
+        Me.Menu_Item_Show.Name = "Menu_Item_Show"
+        Me.Menu_Item_Show.Size = New System.Drawing.Size(145, 22)
+        Me.Menu_Item_Show.Text = "Anzeigen"
         '
-        'Menu_Item_4
+        'Menu_Item_Settings
         '
-        Me.Menu_Item_4.Name = "Menu_Item_4"
-        Me.Menu_Item_4.Size = New System.Drawing.Size(145, 22)
-        Me.Menu_Item_4.Text = "Einstellungen"
+        Me.Menu_Item_Settings.Name = "Menu_Item_Settings"
+        Me.Menu_Item_Settings.Size = New System.Drawing.Size(145, 22)
+        Me.Menu_Item_Settings.Text = "Einstellungen"
         '
-        'Menu_Item_3
+        'Menu_Item_Exit
         '
-        Me.Menu_Item_3.Name = "Menu_Item_3"
-        Me.Menu_Item_3.Size = New System.Drawing.Size(145, 22)
-        Me.Menu_Item_3.Text = "Beenden"
+        Me.Menu_Item_Exit.Name = "Menu_Item_Exit"
+        Me.Menu_Item_Exit.Size = New System.Drawing.Size(145, 22)
+        Me.Menu_Item_Exit.Text = "Beenden"
         '
         'ToolStripSeparator1
         '
         Me.ToolStripSeparator1.Name = "ToolStripSeparator1"
         Me.ToolStripSeparator1.Size = New System.Drawing.Size(142, 6)
         '
-        'Menu_Item_1
+        'Menu_Item_About
         '
-        Me.Menu_Item_1.Name = "Menu_Item_1"
-        Me.Menu_Item_1.Size = New System.Drawing.Size(145, 22)
-        Me.Menu_Item_1.Text = "über"
+        Me.Menu_Item_About.Name = "Menu_Item_About"
+        Me.Menu_Item_About.Size = New System.Drawing.Size(145, 22)
+        Me.Menu_Item_About.Text = "über"
         '
         'L_StationName
         '
@@ -363,16 +363,16 @@ Partial Class Form1
     Friend WithEvents P_Spectrum As PictureBox
     Friend WithEvents NotifyIcon1 As NotifyIcon
     Friend WithEvents ContextMenuStrip1 As ContextMenuStrip
-    Friend WithEvents Menu_Item_2 As ToolStripMenuItem
+    Friend WithEvents Menu_Item_Show As ToolStripMenuItem
     Friend WithEvents ToolStripSeparator1 As ToolStripSeparator
-    Friend WithEvents Menu_Item_1 As ToolStripMenuItem
-    Friend WithEvents Menu_Item_3 As ToolStripMenuItem
+    Friend WithEvents Menu_Item_About As ToolStripMenuItem
+    Friend WithEvents Menu_Item_Exit As ToolStripMenuItem
     Friend WithEvents L_StationName As Label
     Friend WithEvents P_button_next As PictureBox
     Friend WithEvents P_button_back As PictureBox
     Friend WithEvents Ticker1 As Ticker
     Friend WithEvents P_Min As PictureBox
-    Friend WithEvents Menu_Item_4 As ToolStripMenuItem
+    Friend WithEvents Menu_Item_Settings As ToolStripMenuItem
     Friend WithEvents P_Custom_1 As PictureBox
     Friend WithEvents P_Custom_2 As PictureBox
 End Class

@@ -638,18 +638,18 @@ Public Class Form1
 
     End Sub
 
-    Private Sub Menu_Item_1_Click(sender As Object, e As EventArgs) Handles Menu_Item_1.Click
+    Private Sub Menu_Item_About_Click(sender As Object, e As EventArgs) Handles Menu_Item_About.Click
         Dim MyForm As AboutBox1
         MyForm = New AboutBox1
         MyForm.ShowDialog()
 
     End Sub
 
-    Private Sub Menu_Item_2_Click(sender As Object, e As EventArgs) Handles Menu_Item_2.Click
+    Private Sub Menu_Item_Show_Click(sender As Object, e As EventArgs) Handles Menu_Item_Show.Click
         Me.Show()
     End Sub
 
-    Private Sub Menu_Item_3_Click(sender As Object, e As EventArgs) Handles Menu_Item_3.Click
+    Private Sub Menu_Item_Exit_Click(sender As Object, e As EventArgs) Handles Menu_Item_Exit.Click
         Close_Player()
     End Sub
 
@@ -803,7 +803,7 @@ Public Class Form1
     End Sub
 
 
-    Private Sub Menu_Item_4_Click(sender As Object, e As EventArgs) Handles Menu_Item_4.Click
+    Private Sub Menu_Item_Settings_Click(sender As Object, e As EventArgs) Handles Menu_Item_Settings.Click
         Dim Settings As Settings
         Settings = New Settings
         Settings.ShowDialog()

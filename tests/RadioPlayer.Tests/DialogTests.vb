@@ -21,7 +21,7 @@ Public Class DialogTests
                                                 settings.CheckBox_Notification.Checked = True
                                                 settings.Button_OK.PerformClick()
                                             End Sub)
-            Raise(player, "Menu_Item_4_Click")
+            Raise(player, "Menu_Item_Settings_Click")
         End Using
         Assert.Equal(10D, shown_speed)
         Module_User_Ssettings.Scroll_Speed = 1
@@ -41,7 +41,7 @@ Public Class DialogTests
                                                 settings.CheckBox_Autostart.Checked = False
                                                 settings.Button_Abbrechen.PerformClick()
                                             End Sub)
-            Raise(player, "Menu_Item_4_Click")
+            Raise(player, "Menu_Item_Settings_Click")
         End Using
         Assert.Equal(saved, File.ReadAllText(Settings_File))
         Assert.Equal(25, Module_User_Ssettings.Scroll_Speed)
@@ -61,7 +61,7 @@ Public Class DialogTests
                                                 shown = about.Label_Product.Text & " " & about.Label_Version.Text
                                                 about.Button_OK.PerformClick()
                                             End Sub)
-            Raise(player, "Menu_Item_1_Click")
+            Raise(player, "Menu_Item_About_Click")
         End Using
         Assert.Equal("StreamPlayer Version 1.0.0.0", shown)
         player.Dispose()

@@ -217,7 +217,7 @@ Public Class PlayerTests
         Assert.True(player.Visible)
         Raise(player, "NotifyIcon1_MouseDoubleClick", double_click)
         Assert.False(player.Visible)
-        Raise(player, "Menu_Item_2_Click")
+        Raise(player, "Menu_Item_Show_Click")
         Assert.True(player.Visible)
         player.Dispose()
     End Sub
