@@ -24,8 +24,6 @@ Public Class Form1
     ''' </summary>
     Dim Web_Stream As Integer = 0
 
-    Dim RetVal As Integer = 0
-
     Dim is_reconnected As Boolean = False
 
     Dim TimeLapse As Integer = 0
@@ -271,8 +269,8 @@ Public Class Form1
         Else
             ' A stored user volume of 0 counts as unset and leaves the skin's Volume_Value in
             ' force. 80 becomes 0.8.
-            If Int(User_volume) > 0 Then
-                Bass.BASS_ChannelSetAttribute(Web_Stream, BASSAttribute.BASS_ATTRIB_VOL, Int(User_volume) / 100.0F)
+            If User_volume > 0 Then
+                Bass.BASS_ChannelSetAttribute(Web_Stream, BASSAttribute.BASS_ATTRIB_VOL, User_volume / 100.0F)
                 ProgressBar1.Value = User_volume
             End If
 
@@ -339,7 +337,7 @@ Public Class Form1
         If BassTags.BASS_TAG_GetFromURL(Web_Stream, tag_info) Then
             If Not Last_Titel = tag_info.title Then
 
-                Dim tags As [String]() = tag_info.NativeTags
+                Dim tags As String() = tag_info.NativeTags
 
                 If tags.Length > 1 Then
 
@@ -347,9 +345,9 @@ Public Class Form1
                     For i As Integer = 0 To tags.Length - 1
 
                         If full_titel = "" Then
-                            full_titel = tags(i).ToString()
+                            full_titel = tags(i)
                         Else
-                            full_titel = full_titel + "," + tags(i).ToString()
+                            full_titel = full_titel + "," + tags(i)
                         End If
 
                     Next
@@ -367,14 +365,14 @@ Public Class Form1
                     End If
 
                 Else
-                    Current_Titel = tag_info.artist.ToString() + " - " + tag_info.title.ToString()
+                    Current_Titel = tag_info.artist + " - " + tag_info.title
 
                 End If
 
                 ' Last_Titel drives the change check above and, together with Last_Artist, the
                 ' cover search.
-                Last_Titel = tag_info.title.ToString()
-                Last_Artist = tag_info.artist.ToString()
+                Last_Titel = tag_info.title
+                Last_Artist = tag_info.artist
 
                 If Benachrichtigung_Change_Titel Then
                     NotifyIcon1.BalloonTipText = Current_Titel
@@ -503,14 +501,14 @@ Public Class Form1
         ' Scales the 0 to 100 bar to BASS's 0 to 1 volume.
         Bass.BASS_ChannelSetAttribute(Web_Stream, BASSAttribute.BASS_ATTRIB_VOL, ProgressBar1.Value / 100.0F)
 
-        User_volume = CSng(ProgressBar1.Value)
+        User_volume = ProgressBar1.Value
 
     End Sub
 
     Private Sub ProgressBar1_MouseDown(sender As Object, e As MouseEventArgs) Handles ProgressBar1.MouseDown
         ChangeProgress(ProgressBar1, e)
         Bass.BASS_ChannelSetAttribute(Web_Stream, BASSAttribute.BASS_ATTRIB_VOL, ProgressBar1.Value / 100.0F)
-        User_volume = CSng(ProgressBar1.Value)
+        User_volume = ProgressBar1.Value
 
     End Sub
 
@@ -538,7 +536,7 @@ Public Class Form1
         ' Stopped first so no tick queries the stream after it is freed.
         Timer_progress.Enabled = False
 
-        RetVal = CType(Bass.BASS_ChannelStop(Web_Stream), Integer)
+        Bass.BASS_ChannelStop(Web_Stream)
 
         Bass.BASS_StreamFree(Web_Stream)
         Clear_Anzeige()
@@ -580,15 +578,13 @@ Public Class Form1
 
         Try
 
-            httpRes = CType(CType(WebRequest.Create("https://itunes.apple.com/search?term=" + search), HttpWebRequest).GetResponse(), HttpWebResponse)
+            httpRes = CType(WebRequest.Create("https://itunes.apple.com/search?term=" + search).GetResponse(), HttpWebResponse)
             Dim sRes As String = New StreamReader(httpRes.GetResponseStream).ReadToEnd
             Dim json As JObject = JObject.Parse(sRes)
 
             Dim exres As List(Of JToken) = json.Children().ToList
 
             For Each item As JProperty In exres
-                item.CreateReader()
-
                 If item.Value.Type = JTokenType.Array Then
 
                     ' Only the first entry of an array property (the search results) is used. Its
@@ -669,8 +665,6 @@ Public Class Form1
 
         If Not Current_Titel.Trim = "" Then
 
-            Current_Titel = Convert.ToString(Current_Titel)
-
             If Not Trim(Reconnect_Trigger) = "" Then
 
                 ' InStr returns a position, and Not is_reconnected becomes -1 or 0. The bitwise
@@ -687,7 +681,7 @@ Public Class Form1
 
                     Bass.BASS_ChannelSlideAttribute(Web_Stream, BASSAttribute.BASS_ATTRIB_VOL, 0.0F, 2200)
 
-                    RetVal = CType(Bass.BASS_ChannelStop(Web_Stream), Integer)
+                    Bass.BASS_ChannelStop(Web_Stream)
 
                     Bass.BASS_StreamFree(Web_Stream)
 
