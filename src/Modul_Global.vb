@@ -135,8 +135,7 @@ Module Modul_Global
             Dim dl = WebClient1.DownloadString(Filename)
             Dim memIniFile As New memIni
             memIniFile.LoadFromString(dl)
-            Dim ret = memIniFile.ReadString("playlist", "File1", "")
-            Return ret
+            Return memIniFile.ReadString("playlist", "File1", "")
         End Using
     End Function
 
@@ -346,11 +345,9 @@ Module Modul_Global
         Custom_Link_2 = ini.WertLesen("CUSTOM", "Custom_Link_2", "", 1024)
     End Sub
 
-    Private Function Load_Parameters(filename As INIDatei, name As String, def_value As String)
+    Private Function Load_Parameters(ini As INIDatei, name As String, def_value As String)
         ' All layout entries come from the SKIN section. Parts are split on "," without trimming.
-        Dim ret As String = filename.WertLesen(("SKIN"), name, def_value, 1024)
-        Dim ret_array As String() = ret.Split(",")
-        Return ret_array
+        Return ini.WertLesen("SKIN", name, def_value, 1024).Split(",")
     End Function
 
     ''' <summary>
@@ -374,7 +371,7 @@ Module Modul_Global
                 ' Image.FromStream needs its stream for the image's lifetime, so it is copied into
                 ' a new Bitmap before the Using block closes the file. On any failure the error is
                 ' shown and the PictureBox keeps its old image.
-                Pbox.BackgroundImage = CType(New Bitmap(img), Image)
+                Pbox.BackgroundImage = New Bitmap(img)
             End Using
         Catch ex As Exception
             MessageBox.Show("Filename: " & Image_Path & Environment.NewLine & Environment.NewLine & "Exception: " & ex.ToString, "Error Opening Image File")
