@@ -64,7 +64,6 @@ Public Class memIni
     ''' </summary>
     Public Function EraseSection(ByVal Selection As String) As Boolean
         Dim section As String = SelectionStart & Selection & SelectionEnd
-        Dim currentline As String
         Dim tmpList As New List(Of String)
 
         If Not SelectionExsits(Selection) Then
@@ -72,9 +71,8 @@ Public Class memIni
         End If
 
         For Each line As String In IniData
-            currentline = line
-            If Not currentline.StartsWith(section) Then
-                tmpList.Add(currentline)
+            If Not line.StartsWith(section) Then
+                tmpList.Add(line)
             End If
         Next
 
@@ -89,8 +87,7 @@ Public Class memIni
     Public Sub LoadFromFile(ByVal Filename As String)
         Try
             Dim sr As New System.IO.StreamReader(Filename)
-            Dim bfro As String = sr.ReadToEnd()
-            LoadFromString(bfro)
+            LoadFromString(sr.ReadToEnd())
             sr.Close()
 
         Catch ex As Exception
@@ -100,7 +97,7 @@ Public Class memIni
 
     Public Sub LoadFromString(ByVal Source As String)
         ' Only LF is split on; the Trim below also strips the CR of CRLF line endings.
-        Dim sr() As String = Source.Split(CChar(vbLf))
+        Dim lines() As String = Source.Split(CChar(vbLf))
 
         Dim sLine As String = Nothing
         Dim sSelection As String = Nothing
@@ -109,7 +106,7 @@ Public Class memIni
         ' as lines of their own, so a section with no keys disappears.
         IniData = New List(Of String)
 
-        For Each sLine In sr
+        For Each sLine In lines
             sLine = sLine.Trim()
 
             If sLine.Length > 0 Then
@@ -412,11 +409,11 @@ Public Class memIni
         ' Replaces the first line whose section matches and whose key matches once trimmed, as
         ' ReadString reads it.
         For Each line As String In IniData
-            Dim sp As String = CStr(line.IndexOf(SplitChar))
+            Dim sp As Integer = line.IndexOf(SplitChar)
 
             If sp <> IDX_ERROR Then
-                Dim cs As String = line.Substring(0, CInt(sp))
-                line = line.Remove(0, CInt(sp + 1))
+                Dim cs As String = line.Substring(0, sp)
+                line = line.Remove(0, sp + 1)
 
                 If cs.Equals(section) AndAlso line.Split(AssignChar)(0).Trim().Equals(Key) Then
                     Exit For
