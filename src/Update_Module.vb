@@ -44,7 +44,6 @@ Module Update_Module
             End Using
 
             response = request.GetResponse()
-            Dim reader As System.IO.StreamReader = New System.IO.StreamReader(response.GetResponseStream())
             response.Close()
 
         Catch
@@ -116,8 +115,8 @@ Module Update_Module
             Dialog_Release = args.ChangelogURL
 
             If args.IsUpdateAvailable Then
-                Dim dialog_stream As New Form_Update
-                dialog_stream.ShowDialog()
+                Dim dialog_update As New Form_Update
+                dialog_update.ShowDialog()
 
                 If Dialog_Make_Update = True Then
                     Try
