@@ -15,6 +15,8 @@ Public Class ProgramTests
             Dim window As String = Find_Window("^StreamPlayer$", others)
             Dim place As Point = Window_Place(window)
             Xdotool("mousemove " & place.X + 50 & " " & place.Y + 12 & " mousedown 1 mousemove " & place.X - 250 & " " & place.Y - 288 & " mouseup 1")
+            ' The program may take its time over the queued mouse events.
+            Wait_For(Function() Window_Place(window) <> place, 5)
             Dim moved As Point = Window_Place(window)
             Assert.Equal(New Point(place.X - 300, place.Y - 300), moved)
 
